@@ -432,6 +432,8 @@ Partial Public Class mFrmMT2701
             ' Closing it afterwards runs the FormClosed cleanup.
             .ShowDialog()
         End With
+        ' Mono ignores Close on a disabled form, so the form is enabled for it.
+        Me.Enabled = True
         Me.Close()
     End Sub
 

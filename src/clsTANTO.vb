@@ -1,0 +1,21 @@
+Option Strict Off
+Option Explicit On
+
+Imports Npgsql
+
+''' <summary>
+''' 担当者マスタ
+''' </summary>
+Public Class clsTANTO
+    Public mcnnMate As NpgsqlConnection
+    Public mobjcommDB As cls共通処理
+
+    ''' <summary>担当者名称。マスタに無い時は Nothing。</summary>
+    Public Function Fnc担当者名称取得(ByVal intKaisya As Integer, ByVal lngTanto As Long) As String
+        Using cmd As New NpgsqlCommand("SELECT TANTO_NM FROM TANTO WHERE KAISYA = @k AND TANTO = @t", mcnnMate)
+            cmd.Parameters.AddWithValue("k", intKaisya)
+            cmd.Parameters.AddWithValue("t", lngTanto)
+            Return CType(cmd.ExecuteScalar(), String)
+        End Using
+    End Function
+End Class

@@ -1,0 +1,37 @@
+Option Strict Off
+Option Explicit On
+
+Imports Npgsql
+
+''' <summary>
+''' 店舗マスタ
+''' </summary>
+Public Class clsTENPO
+    Public mcnnMate As NpgsqlConnection
+    Public mobjcommDB As cls共通処理
+
+    ''' <summary>店舗名称。マスタに無い時は空文字。</summary>
+    Public Function Fnc店舗名称取得(ByVal intKaisya As Integer, ByVal intTenpo As Integer) As String
+        Using cmd As New NpgsqlCommand("SELECT TENPO_NM FROM TENPO WHERE KAISYA = @k AND TENPO = @t", mcnnMate)
+            cmd.Parameters.AddWithValue("k", intKaisya)
+            cmd.Parameters.AddWithValue("t", intTenpo)
+            Return CStr(If(cmd.ExecuteScalar(), ""))
+        End Using
+    End Function
+
+    ''' <summary>範囲内の店舗コード（昇順）。</summary>
+    Public Function Fnc店舗一覧取得(ByVal intKaisya As Integer, ByVal intFrom As Integer, ByVal intTo As Integer) As List(Of Integer)
+        Dim lst As New List(Of Integer)
+        Using cmd As New NpgsqlCommand("SELECT TENPO FROM TENPO WHERE KAISYA = @k AND TENPO BETWEEN @f AND @t ORDER BY TENPO", mcnnMate)
+            cmd.Parameters.AddWithValue("k", intKaisya)
+            cmd.Parameters.AddWithValue("f", intFrom)
+            cmd.Parameters.AddWithValue("t", intTo)
+            Using rd = cmd.ExecuteReader()
+                While rd.Read()
+                    lst.Add(rd.GetInt32(0))
+                End While
+            End Using
+        End Using
+        Return lst
+    End Function
+End Class
