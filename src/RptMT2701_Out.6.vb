@@ -100,6 +100,8 @@ Partial Public Class RptMT2701_Out
 #End Region
 
 #Region " 店グループヘッダーフォーマット "
+    Private mintTENPO_CD As Integer
+
     ''' <summary>
     ''' Sets the store header for each group. Months with blnADD set print in bold and the rest in
     ''' regular. gMonth is read at 1 to 12 for the twelve month columns.
@@ -173,6 +175,8 @@ Partial Public Class RptMT2701_Out
 
         Dim i As Integer
 
+        mintTENPO_CD = CInt(Me.lblH_TENPO_CD.Text)
+
         ' Header row 2 supplies the store label and the department code and name; the footer reads
         ' rows 1 and 3.
         i = 2
@@ -241,11 +245,12 @@ Partial Public Class RptMT2701_Out
         Me.txtTZKYAKU13.Text = "0"
 
         '店舗の客数を求める
-        num = CInt(lblH_TENPO_CD.Text)
+        ' The footer is formatted after FetchData has read the next store's first record, so the
+        ' store code is the one kept when this group's header was formatted.
+        num = mintTENPO_CD
         objKey(0) = num
         ' Rows.Find with a one-element key needs gdtbTenpoTotal to have a single-column primary
-        ' key whose type matches the Integer store code. The store code text must also be numeric,
-        ' or CInt throws before the lookup.
+        ' key whose type matches the Integer store code.
         dr = gdtbTenpoTotal.Rows.Find(objKey)
         ' No row found: the zeros set above stay in place.
         If dr Is Nothing Then

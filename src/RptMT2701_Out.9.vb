@@ -52,9 +52,9 @@ Partial Public Class RptMT2701_Out
                             dtbTitle.Rows.Add(r)
                         End If
                         ' This check is separate from the one above. With gintIni処理店舗 other than
-                        ' 99999 and a flag of 10, two store rows with the same POSY are added and
-                        ' intJ rises by 2.
-                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 10 Then
+                        ' 99999 and a flag of 10 or 11, two store rows with the same POSY are added
+                        ' and intJ rises by 2.
+                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ = intJ + 1
                             r = dtbTitle.NewRow
                             r.Item("POSY") = .gudt項目Data(i).mintPosY

@@ -180,11 +180,7 @@ Public Class cls共通処理
     Public Function pfcCSV_Write_Item(ByVal strPGMID As String, ByVal blnAdd As Boolean, ByVal strData As String) As Boolean
         Try
             Using sw As New StreamWriter(mstrCSV_Write_File_Name, blnAdd, mShift_JIS)
-                If blnAdd Then
-                    sw.WriteLine(strData)
-                Else
-                    sw.Write(strData)
-                End If
+                sw.Write(If(blnAdd, strData & vbNewLine, strData))
             End Using
             Return True
         Catch ex As Exception
