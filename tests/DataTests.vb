@@ -76,7 +76,7 @@ Public Class DataTests
         RunProgram(Sub(frm, scr)
                        scr.txt日付From.Text = "2026/12/15"
                        scr.txt店舗From.Text = "3" : scr.txt店舗To.Text = "3"
-                       TypeLater(2000, "", "Return")
+                       Answer("|Return")
                        Assert.False(FetchData(frm))
                        Assert.Equal(0, gdtbMain.Rows.Count)
                    End Sub)
@@ -87,7 +87,7 @@ Public Class DataTests
         ResetAll("ALTER TABLE URTZM RENAME COLUMN KYAKU TO KYAKU_X;")
         RunProgram(Sub(frm, scr)
                        scr.txt日付From.Text = "2026/12/15"
-                       TypeLater(2000, "", "Return")
+                       Answer("|Return")
                        Assert.False(FetchData(frm))
                        Assert.True(gFrm集計明細.gblnCancel)
                    End Sub)
@@ -99,7 +99,7 @@ Public Class DataTests
         ResetAll()
         RunProgram(Sub(frm, scr)
                        scr.txt日付From.Text = "2026/12/15"
-                       TypeLater(4000, dir & "/out", "Return")
+                       Answer(dir & "/out|Return")
                        scr.subKey_Go(8)
                        Assert.Equal(dir, gstrIniCSV_WRITE_PATHLast)
                    End Sub)

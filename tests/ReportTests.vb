@@ -47,7 +47,7 @@ Public Class ReportTests
         ResetAll()
         RunProgram(Sub(frm, scr)
                        scr.txt日付From.Text = "2026/12/15"
-                       TypeLater(5000, dir & "/report", "Return")
+                       Answer(dir & "/report|Return")
                        scr.subKey_Go(7)
                        Assert.Equal(1, gobjCommDB.mintPrintSEQ_999)
                        gstrPrinterNm = "TESTPRN"

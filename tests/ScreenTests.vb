@@ -63,7 +63,7 @@ Public Class ScreenTests
         RunProgram(Sub(frm, scr)
                        Assert.False(scr.sub担当者変更("99"))
                        Assert.Equal("00001", scr.CntHP.mcntHP_NAME(8))
-                       TypeLater(1500, "7", "Return")
+                       Answer("7|Return")
                        scr.subKey_Go(13)
                        Assert.Equal("00007", scr.CntHP.mcntHP_NAME(8))
                    End Sub)

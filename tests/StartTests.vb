@@ -91,7 +91,7 @@ Public Class StartTests
         Dim dir = NewFolder()
         Dim cd As New cls共通処理 With {.mstrCSV_Write_Title = "ＣＳＶ書出し", .mstrCSV_Write_Path = dir, .mstrCSV_Write_Name = "a.csv",
                                        .mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV", .mstrCSV_Write_Filter_Chk = ".CSV"}
-        TypeLater(1500, dir & "/data", "Return")
+        Answer(dir & "/data|Return")
         cd.pfcCSV_Write_Main()
         Assert.Equal(0, cd.mintCSV_Write_Status)
         Assert.Equal(dir & "/data.CSV", cd.mstrCSV_Write_File_Name)
@@ -102,10 +102,10 @@ Public Class StartTests
         Assert.Equal("新", File.ReadAllText(cd.mstrCSV_Write_File_Name, ShiftJis))
 
         'an existing file the user does not overwrite, then a cancelled dialog
-        TypeLater(1500, dir & "/data.CSV", "Return", "Tab", "Return")
+        Answer(dir & "/data.CSV|Return", "|Tab Return")
         cd.pfcCSV_Write_Main()
         Assert.Equal(2, cd.mintCSV_Write_Status)
-        TypeLater(1500, "", "Escape")
+        Answer("|Escape")
         cd.pfcCSV_Write_Main()
         Assert.Equal(1, cd.mintCSV_Write_Status)
         cd.mstrCSV_Write_File_Name = dir

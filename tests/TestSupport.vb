@@ -107,14 +107,31 @@ Public Module TestSupport
         Return CBool(CallPrivate(frm, "Fncデータ取得実行"))
     End Function
 
-    ''' <summary>Types into the window that has the focus after delay, as a user at the keyboard.</summary>
-    Public Sub TypeLater(ByVal delayMs As Integer, ByVal text As String, ByVal ParamArray keys() As String)
+    Private ReadOnly mSeen As New HashSet(Of Form)
+
+    ''' <summary>
+    ''' Answers the next dialogs the framework opens (file dialog, message box, input box), one
+    ''' answer each, as a user at the keyboard: "text|keys", e.g. "/tmp/a|Return" or "|Tab Return".
+    ''' </summary>
+    Public Sub Answer(ByVal ParamArray answers() As String)
         Dim th As New Thread(Sub()
-                                 Thread.Sleep(delayMs)
-                                 If text <> "" Then Process.Start("xdotool", "type --delay 20 """ & text & """").WaitForExit()
-                                 For Each k In keys
-                                     Thread.Sleep(300)
-                                     Process.Start("xdotool", "key " & k).WaitForExit()
+                                 For Each a In answers
+                                     Dim dlg As Form = Nothing
+                                     Dim sw = Stopwatch.StartNew()
+                                     Do While dlg Is Nothing AndAlso sw.ElapsedMilliseconds < 120000
+                                         Thread.Sleep(200)
+                                         Try
+                                             dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(
+                                                 Function(f) f.Visible AndAlso Not mSeen.Contains(f) AndAlso Not f.GetType().Assembly.GetName().Name.StartsWith("MT2701"))
+                                         Catch ex As InvalidOperationException
+                                         End Try
+                                     Loop
+                                     If dlg Is Nothing Then Exit Sub
+                                     mSeen.Add(dlg)
+                                     Thread.Sleep(700)
+                                     Dim parts = a.Split("|"c)
+                                     If parts(0) <> "" Then Process.Start("xdotool", "type --delay 20 " & Chr(34) & parts(0) & Chr(34)).WaitForExit()
+                                     If parts(1) <> "" Then Process.Start("xdotool", "key --delay 300 " & parts(1)).WaitForExit()
                                  Next
                              End Sub) With {.IsBackground = True}
         th.Start()
