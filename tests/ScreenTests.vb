@@ -13,6 +13,10 @@ Public Class ScreenTests
                        Assert.Equal({True, True, True, False, True, True}, {scr.Fkey(1), scr.Fkey(3), scr.Fkey(8), scr.Fkey(9), scr.Fkey(13), scr.Fkey(17)})
                        Assert.Equal("MT2701部門年間実績表", scr.Text)
                        Assert.False(scr.mblnERR_On)
+                       'boxes take as many Shift_JIS bytes as the definition allows
+                       scr.txt店舗From.Text = "123456"
+                       scr.txt部門From.Text = "部門1"
+                       Assert.Equal({"12345", "部門"}, {scr.txt店舗From.Text, scr.txt部門From.Text})
                    End Sub)
     End Sub
 

@@ -29,6 +29,29 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub Start_EndsWithItsMessage_WithoutSettingsOrDatabase()
+        Dim dir = NewFolder()
+        For Each strFile In Directory.GetFiles(OutDir, "*.dll").Concat(Directory.GetFiles(OutDir, "MT2701.exe*"))
+            File.Copy(strFile, Path.Combine(dir, Path.GetFileName(strFile)))
+        Next
+        Assert.True(RunExe(dir), "no init settings")
+        Directory.CreateDirectory(Path.Combine(dir, "INI"))
+        File.WriteAllText(Path.Combine(dir, "INI", "初期設定.xml"), File.ReadAllText(Path.Combine(OutDir, "INI", "初期設定.xml"), ShiftJis).Replace("Port=5432", "Port=1"), ShiftJis)
+        Assert.True(RunExe(dir), "no database")
+    End Sub
+
+    'Starts the program in dir, answers its message and tells whether it then ended.
+    Private Shared Function RunExe(ByVal dir As String) As Boolean
+        Using p = Process.Start(New ProcessStartInfo("mono", Path.Combine(dir, "MT2701.exe")) With {.UseShellExecute = False})
+            Threading.Thread.Sleep(6000)
+            Process.Start("xdotool", "key Return").WaitForExit()
+            If p.WaitForExit(20000) Then Return True
+            p.Kill()
+            Return False
+        End Using
+    End Function
+
+    <Fact>
     Public Sub BusinessCalendar_ClosingMonthAndYearStart()
         Dim d As New cls日付管理 With {.mint締日 = 20, .mint期首 = 3, .mintStartDate = 20261215, .mintEndDate = 20261215}
         Assert.True(d.Fnc年月範囲取得())
