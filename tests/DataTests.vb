@@ -94,6 +94,30 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub StopButton_CancelsTheFetch()
+        ResetAll()
+        Dim cd As New cls共通処理 With {.mstrPATH = Application.StartupPath}
+        cd.pfc共通開始()
+        cd.pfcDBOpen()
+        Using tr = cd.mcnnMate.BeginTransaction(), cmd As New Npgsql.NpgsqlCommand("LOCK TABLE URTZM IN ACCESS EXCLUSIVE MODE", cd.mcnnMate, tr)
+            cmd.ExecuteNonQuery()
+            RunProgram(Sub(frm, scr)
+                           scr.txt日付From.Text = "2026/12/15"
+                           Dim tmr As New Timer With {.Interval = 500}
+                           AddHandler tmr.Tick, Sub()
+                                                    tmr.Stop()
+                                                    Assert.True(gFrm集計明細.Visible)
+                                                    gFrm集計明細.Controls.OfType(Of Button)().First(Function(b) b.Text = "中止").PerformClick()
+                                                End Sub
+                           tmr.Start()
+                           Assert.False(FetchData(frm))
+                           Assert.True(gFrm集計明細.gblnCancel)
+                       End Sub)
+        End Using
+        cd.mcnnMate.Close()
+    End Sub
+
+    <Fact>
     Public Sub F8_WritesTheCsv()
         Dim dir = NewFolder()
         ResetAll()

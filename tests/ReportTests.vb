@@ -40,6 +40,27 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub F5_ShowsThePagesUntilClosed()
+        ResetAll()
+        Dim pages = 0
+        RunProgram(Sub(frm, scr)
+                       scr.txt日付From.Text = "2026/12/15"
+                       Dim tmr As New Timer With {.Interval = 200}
+                       AddHandler tmr.Tick, Sub()
+                                                Dim prv = Application.OpenForms.OfType(Of mFrmRptPrint)().FirstOrDefault(Function(x) x.Visible)
+                                                If prv Is Nothing Then Exit Sub
+                                                tmr.Stop()
+                                                pages = prv.Viewer1.Document.Pages.Count
+                                                prv.Close()
+                                            End Sub
+                       tmr.Start()
+                       scr.subKey_Go(5)
+                       Assert.Equal(1, gintPrintType)
+                   End Sub)
+        Assert.Equal(6, pages)
+    End Sub
+
+    <Fact>
     Public Sub F7_WritesThePdf_AndF6PrintsToTheSpool()
         Dim dir = NewFolder()
         Dim spool = Path.Combine(OutDir, "spool", "TESTPRN")
