@@ -238,13 +238,6 @@ Public Module ModMT2701_Main
     Public gintIni移動反映 As Integer
 #End Region
 
-    ''' <summary>ヘッダーの名称（初期設定の名称）</summary>
-    Public ReadOnly Property gstrName As String
-        Get
-            Return gstrIni名称
-        End Get
-    End Property
-
     ''' <summary>店舗名称取得（店舗マスタ）</summary>
     Public Function gFnc店舗名称取得(ByVal intTenpo As Integer) As String
         Return gobjTenpo.Fnc店舗名称取得(gintIni会社, intTenpo)

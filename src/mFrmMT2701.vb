@@ -294,7 +294,7 @@ Partial Public Class mFrmMT2701
             'ヘッダー（見出し）項目の設定
             .CntHP.mcntHP_Init()
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
-            .CntHP.mcntHP_NAME(1) = gstrName
+            .CntHP.mcntHP_NAME(1) = gstrIni名称
             .CntHP.mcntHP_NAME(2) = gstrVER
 
             .CntHP.mcntHP_NAME(3) = "店舗番号:"
