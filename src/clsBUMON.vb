@@ -34,17 +34,7 @@ Public Class clsBUMON
             dtb.Columns.Add("TENPO", GetType(Integer))
             dtb.Columns.Add("BUMON", GetType(Integer))
         End If
-        Dim lstBumon As New List(Of Integer)
-        Using cmd As New NpgsqlCommand("SELECT BUMON FROM BUMON WHERE KAISYA = @k AND BUMON BETWEEN @f AND @t ORDER BY BUMON", mcnnMate)
-            cmd.Parameters.AddWithValue("k", mintKaisya)
-            cmd.Parameters.AddWithValue("f", intBumonFrom)
-            cmd.Parameters.AddWithValue("t", intBumonTo)
-            Using rd = cmd.ExecuteReader()
-                While rd.Read()
-                    lstBumon.Add(rd.GetInt32(0))
-                End While
-            End Using
-        End Using
+        Dim lstBumon = clsTENPO.Fncコード一覧取得(mcnnMate, "BUMON", mintKaisya, intBumonFrom, intBumonTo)
         Dim lstTenpo As New List(Of Integer)
         If blnItem Then lstTenpo.AddRange(gobjTenpo.Fnc店舗一覧取得(mintKaisya, intTenpoFrom, intTenpoTo))
         If blnAll Then lstTenpo.Add(99999)

@@ -21,8 +21,14 @@ Public Class clsTENPO
 
     ''' <summary>範囲内の店舗コード（昇順）。</summary>
     Public Function Fnc店舗一覧取得(ByVal intKaisya As Integer, ByVal intFrom As Integer, ByVal intTo As Integer) As List(Of Integer)
+        Return Fncコード一覧取得(mcnnMate, "TENPO", intKaisya, intFrom, intTo)
+    End Function
+
+    ''' <summary>マスタ（コード列はテーブルと同名）の範囲内のコード（昇順）。</summary>
+    Public Shared Function Fncコード一覧取得(ByVal cnn As NpgsqlConnection, ByVal strTable As String, ByVal intKaisya As Integer,
+                                             ByVal intFrom As Integer, ByVal intTo As Integer) As List(Of Integer)
         Dim lst As New List(Of Integer)
-        Using cmd As New NpgsqlCommand("SELECT TENPO FROM TENPO WHERE KAISYA = @k AND TENPO BETWEEN @f AND @t ORDER BY TENPO", mcnnMate)
+        Using cmd As New NpgsqlCommand("SELECT " & strTable & " FROM " & strTable & " WHERE KAISYA = @k AND " & strTable & " BETWEEN @f AND @t ORDER BY 1", cnn)
             cmd.Parameters.AddWithValue("k", intKaisya)
             cmd.Parameters.AddWithValue("f", intFrom)
             cmd.Parameters.AddWithValue("t", intTo)
