@@ -11,7 +11,12 @@ if [ "$need" = 1 ]; then
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-devel libmono-i18n4.0-all xvfb xdotool fonts-ipafont-gothic postgresql >/dev/null
 fi
 ver=$(ls /etc/postgresql | sort -n | tail -1)
-pg_ctlcluster "$ver" main start 2>/dev/null || true
+# A cluster left by a killed server may not start again: then its stale socket lock goes, and if
+# it still fails the cluster is made anew (the database is loaded from db/MT2701.sql below anyway).
+pg_isready -q -h localhost || pg_ctlcluster "$ver" main start || {
+  rm -f /var/run/postgresql/.s.PGSQL.*
+  pg_ctlcluster "$ver" main start || { pg_dropcluster --stop "$ver" main; pg_createcluster "$ver" main --start; }
+}
 for i in $(seq 1 30); do pg_isready -q -h localhost && break; sleep 1; done
 su postgres -c "psql -qc \"DO \\\$\\\$ BEGIN IF NOT EXISTS (SELECT FROM pg_roles WHERE rolname = 'mt2701') THEN CREATE ROLE mt2701 LOGIN PASSWORD 'mt2701'; END IF; END \\\$\\\$;\""
 su postgres -c "psql -tAc \"SELECT 1 FROM pg_database WHERE datname = 'mt2701'\"" | grep -q 1 || su postgres -c "createdb -O mt2701 mt2701"
