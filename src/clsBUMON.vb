@@ -13,11 +13,7 @@ Public Class clsBUMON
 
     ''' <summary>部門名称。マスタに無い時は空文字。</summary>
     Public Function Fnc部門名称取得(ByVal intKaisya As Integer, ByVal intBumon As Integer) As String
-        Using cmd As New NpgsqlCommand("SELECT BUMON_NM FROM BUMON WHERE KAISYA = @k AND BUMON = @b", mcnnMate)
-            cmd.Parameters.AddWithValue("k", intKaisya)
-            cmd.Parameters.AddWithValue("b", intBumon)
-            Return CStr(If(cmd.ExecuteScalar(), ""))
-        End Using
+        Return If(clsTENPO.Fnc名称取得(mcnnMate, "BUMON", intKaisya, intBumon), "")
     End Function
 
     ''' <summary>全部門を店舗の範囲分（blnItem）と 99999（blnAll）の行として dtb へ。</summary>

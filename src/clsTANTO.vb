@@ -12,10 +12,6 @@ Public Class clsTANTO
 
     ''' <summary>担当者名称。マスタに無い時は Nothing。</summary>
     Public Function Fnc担当者名称取得(ByVal intKaisya As Integer, ByVal lngTanto As Long) As String
-        Using cmd As New NpgsqlCommand("SELECT TANTO_NM FROM TANTO WHERE KAISYA = @k AND TANTO = @t", mcnnMate)
-            cmd.Parameters.AddWithValue("k", intKaisya)
-            cmd.Parameters.AddWithValue("t", lngTanto)
-            Return CType(cmd.ExecuteScalar(), String)
-        End Using
+        Return clsTENPO.Fnc名称取得(mcnnMate, "TANTO", intKaisya, lngTanto)
     End Function
 End Class

@@ -12,10 +12,15 @@ Public Class clsTENPO
 
     ''' <summary>店舗名称。マスタに無い時は空文字。</summary>
     Public Function Fnc店舗名称取得(ByVal intKaisya As Integer, ByVal intTenpo As Integer) As String
-        Using cmd As New NpgsqlCommand("SELECT TENPO_NM FROM TENPO WHERE KAISYA = @k AND TENPO = @t", mcnnMate)
+        Return If(Fnc名称取得(mcnnMate, "TENPO", intKaisya, intTenpo), "")
+    End Function
+
+    ''' <summary>マスタ（コード列はテーブルと同名、名称列は _NM）の名称。無い時は Nothing。</summary>
+    Public Shared Function Fnc名称取得(ByVal cnn As NpgsqlConnection, ByVal strTable As String, ByVal intKaisya As Integer, ByVal lngCd As Long) As String
+        Using cmd As New NpgsqlCommand("SELECT " & strTable & "_NM FROM " & strTable & " WHERE KAISYA = @k AND " & strTable & " = @c", cnn)
             cmd.Parameters.AddWithValue("k", intKaisya)
-            cmd.Parameters.AddWithValue("t", intTenpo)
-            Return CStr(If(cmd.ExecuteScalar(), ""))
+            cmd.Parameters.AddWithValue("c", lngCd)
+            Return CType(cmd.ExecuteScalar(), String)
         End Using
     End Function
 
