@@ -22,4 +22,5 @@ su postgres -c "psql -qc \"DO \\\$\\\$ BEGIN IF NOT EXISTS (SELECT FROM pg_roles
 su postgres -c "psql -tAc \"SELECT 1 FROM pg_database WHERE datname = 'mt2701'\"" | grep -q 1 || su postgres -c "createdb -O mt2701 mt2701"
 PGPASSWORD=mt2701 psql -q -h localhost -U mt2701 -d mt2701 -v ON_ERROR_STOP=1 -f db/MT2701.sql
 export MONO_IOMAP=all
-xvfb-run -a timeout 1800 dotnet test tests/MT2701.Tests.vbproj
+# A test that hangs (a dialog that never closes) fails after 5 minutes instead of holding the run.
+xvfb-run -a timeout 1800 dotnet test tests/MT2701.Tests.vbproj --blame-hang-timeout 5min --blame-hang-dump-type none

@@ -112,12 +112,13 @@ Public Class Frm集計明細
         Return DialogResult.OK
     End Function
 
-    '画面が出てから集計する（Shown は最初の表示でしか起きないため Timer で）
+    '画面が出てから集計する（Shown は最初の表示でしか起きないため Timer で）。
+    '閉じるのは DialogResult で（Mono は条件画面などほかのモーダル画面がアクティブな間 Close を無視する）
     Private Sub tmrStart_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrStart.Tick
         tmrStart.Stop()
         Refresh()
         gblnCancel = Not FncSelect()
-        Close()
+        DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnStop_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnStop.Click

@@ -35,8 +35,9 @@ Public Class mFrmRptPrint
         End Select
     End Sub
 
+    '印刷・ＰＤＦは出したら閉じる。DialogResult で（Mono は条件画面などほかのモーダル画面がアクティブな間 Close を無視する）
     Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
-        If gintPrintType <> 1 Then Close()
+        If gintPrintType <> 1 Then DialogResult = DialogResult.OK
     End Sub
 
     Private Sub mFrmRptPrint_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown

@@ -278,10 +278,17 @@ Namespace Frmプリント範囲
                     mblnChk_Cancel = True
                     RaiseEvent Frmプリント範囲_Disp_New_Go()
                 Case 13
-                    sub担当者変更(InputBox("担当者番号を入力してください。", Text, Format(glngIni担当者, "00000")))
+                    '登録のない番号は Frmプリント範囲_Out を起こさない（ステータス行のメッセージを残す）
+                    If Not sub担当者変更(InputBox("担当者番号を入力してください。", Text, Format(glngIni担当者, "00000"))) Then intKey = 0
             End Select
-            RaiseEvent Frmプリント範囲_Out(intKey)
+            If intKey > 0 Then RaiseEvent Frmプリント範囲_Out(intKey)
             If Not IsDisposed Then CntFP.subShift((ModifierKeys And Keys.Shift) = Keys.Shift)
+            'ダイアログから戻った時、Mono は入力中の箱へフォーカスを戻さずキーが届かなくなるので戻す（ステータス行はそのまま）
+            If Not IsDisposed AndAlso ActiveControl IsNot Nothing AndAlso Not ActiveControl.Focused Then
+                Dim strMsg = CntFP.mcntFPstrMsg
+                ActiveControl.Focus()
+                CntFP.mcntFPstrMsg = strMsg : CntFP.cntsubFP_Disp(5)
+            End If
         End Sub
 
         ''' <summary>担当者マスタにある番号なら担当者とヘッダーを変える。</summary>

@@ -40,24 +40,31 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub F5_ShowsThePagesUntilClosed()
+    Public Sub F5_ShowsThePagesUntilClosed_AgainByKeyWhileTheScreenHasTheFocus()
         ResetAll()
-        Dim pages = 0
+        Dim pages As New List(Of Integer)
         RunProgram(Sub(frm, scr)
                        scr.txt日付From.Text = "2026/12/15"
                        Dim tmr As New Timer With {.Interval = 200}
                        AddHandler tmr.Tick, Sub()
                                                 Dim prv = Application.OpenForms.OfType(Of mFrmRptPrint)().FirstOrDefault(Function(x) x.Visible)
-                                                If prv Is Nothing Then Exit Sub
-                                                tmr.Stop()
-                                                pages = prv.Viewer1.Document.Pages.Count
-                                                prv.Close()
+                                                If prv Is Nothing OrElse prv.Tag IsNot Nothing Then Exit Sub
+                                                prv.Tag = True
+                                                pages.Add(prv.Viewer1.Document.Pages.Count)
+                                                Process.Start("xdotool", "windowfocus " & TopWindow(prv) & " key Escape")
                                             End Sub
                        tmr.Start()
-                       scr.subKey_Go(5)
+                       For Each n In {1, 2}
+                           Process.Start("xdotool", "windowfocus " & TopWindow(scr) & " key F5")
+                           Dim sw = Stopwatch.StartNew()
+                           Do While pages.Count < n AndAlso sw.ElapsedMilliseconds < 60000
+                               Application.DoEvents()
+                               Threading.Thread.Sleep(50)
+                           Loop
+                       Next
                        Assert.Equal(1, gintPrintType)
                    End Sub)
-        Assert.Equal(6, pages)
+        Assert.Equal({6, 6}, pages)
     End Sub
 
     <Fact>
@@ -69,6 +76,7 @@ Public Class ReportTests
         RunProgram(Sub(frm, scr)
                        scr.txt日付From.Text = "2026/12/15"
                        Answer(dir & "/report|Return")
+                       Process.Start("xdotool", "windowfocus " & TopWindow(scr)).WaitForExit()
                        scr.subKey_Go(7)
                        Assert.Equal(1, gobjCommDB.mintPrintSEQ_999)
                        gstrPrinterNm = "TESTPRN"

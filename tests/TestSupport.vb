@@ -137,6 +137,11 @@ Public Module TestSupport
         th.Start()
     End Sub
 
+    ''' <summary>The X window of a form's frame: xdotool gives it the focus as a window manager does on a click.</summary>
+    Public Function TopWindow(ByVal frm As Form) As Long
+        Return Type.GetType("System.Windows.Forms.Hwnd, System.Windows.Forms").GetMethod("ObjectFromHandle").Invoke(Nothing, {frm.Handle}).WholeWindow.ToInt64()
+    End Function
+
     Public Function Row(ByVal intTenpo As Integer, ByVal intBumon As Integer) As DataRow
         Return gdtbMain.Rows.Find(New Object() {intTenpo, intBumon})
     End Function
