@@ -62,6 +62,7 @@ Public Class ReportTests
                                Threading.Thread.Sleep(50)
                            Loop
                        Next
+                       tmr.Stop()
                        Assert.Equal(1, gintPrintType)
                    End Sub)
         Assert.Equal({6, 6}, pages)
