@@ -107,8 +107,8 @@ Partial Public Class RptMT2701_Out
     ''' regular. gMonth is read at 1 to 12 for the twelve month columns.
     ''' </summary>
     Private Sub GrpHeadTENPO_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles GrpHeadTENPO.Format
-        Dim BFont As New Font("MS UI Gothic", 9, FontStyle.Bold)
-        Dim MFont As New Font("MS UI Gothic", 9, FontStyle.Regular)
+        Static BFont As New Font("MS UI Gothic", 9, FontStyle.Bold)
+        Static MFont As New Font("MS UI Gothic", 9, FontStyle.Regular)
 
         ' Both the bold and the regular branch are needed, because without the regular branch a
         ' label made bold for one store would stay bold for the next.

@@ -150,6 +150,7 @@ Partial Public Class mFrmMT2701
             Case 17
                 wFrmP = New FrmMT2701_設定
                 wFrmP.ShowDialog()
+                wFrmP.Dispose()
                 wFrmP = Nothing
                 '②2008/01/24 add
                 wFrmPrn.CntFP.cntsubFP_Disp(1)       '初期画面へ戻る --- Add -----
@@ -168,6 +169,7 @@ Partial Public Class mFrmMT2701
                         ' preview, 3 PDF.
                         gintPrintType = 1
                         wFrmR.ShowDialog()
+                        wFrmR.Dispose()
                         wFrmR = Nothing
                     Else
                     End If
@@ -193,6 +195,7 @@ Partial Public Class mFrmMT2701
                         gFrmプリント範囲.CntFP.Refresh()
 
                         wFrmR.ShowDialog()
+                        wFrmR.Dispose()
                         wFrmR = Nothing
 
                         If gobjCommDB.FncGET_MSG(25, 25) = True Then
@@ -223,6 +226,7 @@ Partial Public Class mFrmMT2701
                         If wintRESULT = 0 Then
                             gintPrintType = 3
                             wFrmR.ShowDialog()
+                            wFrmR.Dispose()
                             wFrmR = Nothing
                         End If
                     Else                                             '2009/06/19

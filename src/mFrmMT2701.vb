@@ -229,6 +229,8 @@ Partial Public Class mFrmMT2701
         ' The screen definition must be read here because Shown copies the item arrays it fills
         ' into the print-range dialog.
         subXml_画面定義_Read()
+        ' A definition that could not be read closed the form, and FormClosed let go of the objects used below.
+        If Me.IsDisposed Then Exit Sub
 
         'システム環境の取得
         gobjSystm.subシステム_Clear_All()
@@ -256,6 +258,8 @@ Partial Public Class mFrmMT2701
 
     Private Sub FrmMT2701_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim i As Integer
+        ' Mono raises Shown for a form that Load closed as well.
+        If Me.IsDisposed Then Exit Sub
         '印刷帳票初期設定
         With gFrmプリント範囲
             AddHandler .Frmプリント範囲_ShownGo, AddressOf Me.gFrmプリント範囲_ShownGo
@@ -469,6 +473,8 @@ Partial Public Class mFrmMT2701
                     End If
                 End With
                 sr.Close()
+                ' Mono ignores Close on a disabled form, so the form is enabled for it.
+                Me.Enabled = True
                 Me.Close()
             End Try
         Else
