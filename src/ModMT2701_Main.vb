@@ -49,7 +49,7 @@ Public Module ModMT2701_Main
 
     ''' <summary>コマンドライン引数</summary>
     Public Structure udtCommandData
-        Dim mstrConnand As String
+        Dim mstrCommand As String
     End Structure
 
     ''' <summary>チェックボックス・ラジオボックスのグループ定義</summary>
@@ -211,7 +211,7 @@ Public Module ModMT2701_Main
     Public gintIni端末 As Integer
     Public gstrIni端末名称 As String
     Public glngIni担当者 As Long
-    Public gintInt複数起動 As Integer
+    Public gintIni複数起動 As Integer
     Public gstrIniオラクル As String
     Public gstrIniCSV_READ_PATH As String
     Public gstrIniCSV_READ_PATHLast As String

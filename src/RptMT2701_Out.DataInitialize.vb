@@ -43,7 +43,7 @@ Partial Public Class RptMT2701_Out
         Fields("TITLE").Value = ModMT2701_Main.gHeaderTitle
 
         '明細数取得 ディテールの行数を入れる
-        ModMT2701_Main.gcntFP.mcntFPintPbar(0) = mintDitailMax
+        ModMT2701_Main.gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
 

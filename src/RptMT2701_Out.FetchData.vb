@@ -21,9 +21,9 @@ Partial Public Class RptMT2701_Out
         mintL = 0
 
         '二頁目以降の場合
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             ' This check runs before any row is read, so gdtbMain is indexed only from 0 to
-            ' mintDitailMax - 1. The table must therefore hold at least mintDitailMax rows.
+            ' mintDetailMax - 1. The table must therefore hold at least mintDetailMax rows.
             eArgs.EOF = True
             Exit Sub
         End If

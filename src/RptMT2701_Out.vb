@@ -9,7 +9,7 @@ Partial Public Class RptMT2701_Out
     ''' The row count is read once when the report is constructed, so gdtbMain must already be
     ''' filled; rows added afterwards are not counted.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
 
 #End Region
 

@@ -18,7 +18,7 @@ Partial Public Class RptMT2701_Out
         Dim drv As DataRowView
 
         '検索条件（タイトル）部品生成
-        subdtbTilet_New_Set(myTable)
+        subdtbTitle_New_Set(myTable)
 
         Rowcount = -1
 
@@ -109,7 +109,7 @@ Partial Public Class RptMT2701_Out
     ''' Clear removes rows only, so the table must not already have these columns, or Add throws on
     ''' the duplicate name.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         dtbtitle.Clear()
 

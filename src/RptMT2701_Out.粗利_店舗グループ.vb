@@ -287,7 +287,7 @@ Partial Public Class RptMT2701_Out
 
 
         '合計アイテムを印字する
-        Su店合計アイテム名称()
+        Sub店合計アイテム名称()
 
         '売上金額の割合
         Sub店舗売上昨年対比()
@@ -310,7 +310,7 @@ Partial Public Class RptMT2701_Out
     ''' Prints the footer item labels from header row 1, items 1 to 14, each followed by " : ". The
     ''' department name comes from header row 3, item 2.
     ''' </summary>
-    Private Sub Su店合計アイテム名称()
+    Private Sub Sub店合計アイテム名称()
 
         Dim intIndex As Integer '見出し位置
 

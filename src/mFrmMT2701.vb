@@ -34,7 +34,7 @@ Partial Public Class mFrmMT2701
 
     Private mblnBumonFree_Get As Boolean = False
     Private mblnMakerFree_Get As Boolean = False
-    Private mblnkisetFree_Get As Boolean = False
+    Private mblnKisetuFree_Get As Boolean = False
 
     Public Sub New()
         InitializeComponent()
@@ -177,7 +177,7 @@ Partial Public Class mFrmMT2701
         gintIni端末 = gobjCommDB.Xml初期設定.Xml端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
-        gintInt複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
+        gintIni複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
@@ -445,10 +445,10 @@ Partial Public Class mFrmMT2701
 
         ' Only entry 1 of the command data sets the processing type. Empty gives 0. Val reads
         ' leading digits, so "3x" gives 3 and "abc" gives 0.
-        If gudtCommandData(1).mstrConnand = "" Then
+        If gudtCommandData(1).mstrCommand = "" Then
             gint処理タイプ = 0
         Else
-            gint処理タイプ = Val(gudtCommandData(1).mstrConnand)
+            gint処理タイプ = Val(gudtCommandData(1).mstrCommand)
         End If
 
     End Sub

@@ -59,15 +59,15 @@ Partial Public Class mFrmMT2701
 
             Select Case intI
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next
 
@@ -744,12 +744,12 @@ Partial Public Class mFrmMT2701
 
                 Case 105
 
-                    ' Sub季節自由選択 runs at most once while mblnkisetFree_Get stays T.
-                    If mblnkisetFree_Get = T Then Exit Sub
+                    ' Sub季節自由選択 runs at most once while mblnKisetuFree_Get stays T.
+                    If mblnKisetuFree_Get = T Then Exit Sub
 
                     .Sub季節自由選択()
 
-                    mblnkisetFree_Get = T
+                    mblnKisetuFree_Get = T
 
             End Select
 
