@@ -10,16 +10,6 @@ Partial Public Class RptMT2701_Out
     ''' </summary>
     Private Sub RptMT2701_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
-        Dim mintR As Integer
-        Dim mintL As Integer
-        Dim mstrP(0) As Object
-        Dim mintCnt As Integer
-        Dim mstrPOFF_KBN as String
-
-        mintCnt = gdtbMain.Columns.Count
-
-        mintL = 0
-
         '二頁目以降の場合
         If mintI > mintDetailMax - 1 Then
             ' This check runs before any row is read, so gdtbMain is indexed only from 0 to

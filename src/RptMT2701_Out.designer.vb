@@ -1,10 +1,6 @@
 Partial Public Class RptMT2701_Out
     Inherits DataDynamics.ActiveReports.ActiveReport
 
-    Private mintGyo As Integer
-    Private mintDataMax As Integer
-    Private mintMaxPage As Integer
-    Private mintPage As Integer
     Private TextBox As DataDynamics.ActiveReports.TextBox
     Private Label As DataDynamics.ActiveReports.Label
     Private Label2 As DataDynamics.ActiveReports.Label

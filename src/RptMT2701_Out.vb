@@ -4,7 +4,6 @@ Partial Public Class RptMT2701_Out
 #Region "変数定義"
 
     Private mintI As Integer = 0
-    Private i As Integer = 1
     ''' <summary>
     ''' The row count is read once when the report is constructed, so gdtbMain must already be
     ''' filled; rows added afterwards are not counted.

@@ -47,61 +47,57 @@ Partial Public Class RptMT2701_Out
 
 
         myTable = Nothing
-        Dim mintI2 As Integer = 2
         ' The label is shown only when this group's flag is 1. A type outside 1 to 8 makes the
         ' label visible but leaves its text unchanged.
-        If Not gudtラジオボックス項目Data(mintI2).mintFlag = 1 Then
+        If Not gudtラジオボックス項目Data(2).mintFlag = 1 Then
         Else
             ' lbl11 shows group 2 and lbl12 shows group 1, so the label numbers do not follow the
             ' group index.
             lbl11.Visible = True
             Select Case gintRbn2_Type
                 ' The text is the group name, two spaces, then the name of the chosen option.
-                Case 1 : lbl11.Text = gudtラジオボックス項目Data(mintI2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI2).mstrchkNm1
-                Case 2 : lbl11.Text = gudtラジオボックス項目Data(mintI2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI2).mstrchkNm2
-                Case 3 : lbl11.Text = gudtラジオボックス項目Data(mintI2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI2).mstrchkNm3
-                Case 4 : lbl11.Text = gudtラジオボックス項目Data(mintI2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI2).mstrchkNm4
-                Case 5 : lbl11.Text = gudtラジオボックス項目Data(mintI2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI2).mstrchkNm5
-                Case 6 : lbl11.Text = gudtラジオボックス項目Data(mintI2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI2).mstrchkNm6
-                Case 7 : lbl11.Text = gudtラジオボックス項目Data(mintI2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI2).mstrchkNm7
-                Case 8 : lbl11.Text = gudtラジオボックス項目Data(mintI2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI2).mstrchkNm8
+                Case 1 : lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(2).mstrchkNm1
+                Case 2 : lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(2).mstrchkNm2
+                Case 3 : lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(2).mstrchkNm3
+                Case 4 : lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(2).mstrchkNm4
+                Case 5 : lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(2).mstrchkNm5
+                Case 6 : lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(2).mstrchkNm6
+                Case 7 : lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(2).mstrchkNm7
+                Case 8 : lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(2).mstrchkNm8
 
             End Select
         End If
 
-        Dim mintI1 As Integer = 1
-        If Not gudtラジオボックス項目Data(mintI1).mintFlag = 1 Then
+        If Not gudtラジオボックス項目Data(1).mintFlag = 1 Then
         Else
             lbl12.Visible = True
             Select Case gintRbn1_Type
-                Case 1 : lbl12.Text = gudtラジオボックス項目Data(mintI1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI1).mstrchkNm1
-                Case 2 : lbl12.Text = gudtラジオボックス項目Data(mintI1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI1).mstrchkNm2
-                Case 3 : lbl12.Text = gudtラジオボックス項目Data(mintI1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI1).mstrchkNm3
-                Case 4 : lbl12.Text = gudtラジオボックス項目Data(mintI1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI1).mstrchkNm4
-                Case 5 : lbl12.Text = gudtラジオボックス項目Data(mintI1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI1).mstrchkNm5
-                Case 6 : lbl12.Text = gudtラジオボックス項目Data(mintI1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI1).mstrchkNm6
-                Case 7 : lbl12.Text = gudtラジオボックス項目Data(mintI1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI1).mstrchkNm7
-                Case 8 : lbl12.Text = gudtラジオボックス項目Data(mintI1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI1).mstrchkNm8
+                Case 1 : lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(1).mstrchkNm1
+                Case 2 : lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(1).mstrchkNm2
+                Case 3 : lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(1).mstrchkNm3
+                Case 4 : lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(1).mstrchkNm4
+                Case 5 : lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(1).mstrchkNm5
+                Case 6 : lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(1).mstrchkNm6
+                Case 7 : lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(1).mstrchkNm7
+                Case 8 : lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(1).mstrchkNm8
             End Select
         End If
 
-        Dim mintI3 As Integer = 3
-        If Not gudtラジオボックス項目Data(mintI3).mintFlag = 1 Then
+        If Not gudtラジオボックス項目Data(3).mintFlag = 1 Then
         Else
             lbl13.Visible = True
             Select Case gintRbn3_Type
-                Case 1 : lbl13.Text = gudtラジオボックス項目Data(mintI3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI3).mstrchkNm1
-                Case 2 : lbl13.Text = gudtラジオボックス項目Data(mintI3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI3).mstrchkNm2
-                Case 3 : lbl13.Text = gudtラジオボックス項目Data(mintI3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI3).mstrchkNm3
-                Case 4 : lbl13.Text = gudtラジオボックス項目Data(mintI3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI3).mstrchkNm4
-                Case 5 : lbl13.Text = gudtラジオボックス項目Data(mintI3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI3).mstrchkNm5
-                Case 6 : lbl13.Text = gudtラジオボックス項目Data(mintI3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI3).mstrchkNm6
-                Case 7 : lbl13.Text = gudtラジオボックス項目Data(mintI3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI3).mstrchkNm7
-                Case 8 : lbl13.Text = gudtラジオボックス項目Data(mintI3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(mintI3).mstrchkNm8
+                Case 1 : lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(3).mstrchkNm1
+                Case 2 : lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(3).mstrchkNm2
+                Case 3 : lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(3).mstrchkNm3
+                Case 4 : lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(3).mstrchkNm4
+                Case 5 : lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(3).mstrchkNm5
+                Case 6 : lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(3).mstrchkNm6
+                Case 7 : lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(3).mstrchkNm7
+                Case 8 : lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm + Space(2) + gudtラジオボックス項目Data(3).mstrchkNm8
             End Select
         End If
 
-        Dim mintI4 As Integer = 1
 
     End Sub
 
