@@ -25,48 +25,47 @@ Partial Public Class mFrmMT2701
         strHead &= gudt帳票ヘッダー項目Data(2).mstrHeaderNm4 & ","
 
         '中区分
-        Dim i33 As Integer = 1      ' 中区分用
-        ' i33 is never changed, so all twelve months and the subtotal block take their titles from
-        ' header set 1. Each month adds 14 columns, giving 4 + 12×14 + 14 = 186 titles.
-        For i32 As Integer = 1 To 12  ' 月別
+        ' All twelve months and the subtotal block take their titles from header set 1 (中区分).
+        ' Each month adds 14 columns, giving 4 + 12×14 + 14 = 186 titles.
+        For intMonth As Integer = 1 To 12  ' 月別
 
             ' The month prefix is zero-padded to six digits, so a value of 4 gives "000004_".
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm1 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm2 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm3 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm4 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm5 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm1 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm2 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm3 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm4 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm5 & ","
 
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm6 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm7 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm6 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm7 & ","
 
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm8 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm9 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm10 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm11 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm12 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm13 & ","
-            strHead &= Format(gMonth(i32).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm14 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm8 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm9 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm10 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm11 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm12 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm13 & ","
+            strHead &= Format(gMonth(intMonth).intMonth, "000000") & "_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm14 & ","
 
         Next
 
 
         ' The subtotal titles use the same 14 names as the months, with "小計_" in place of the
         ' month prefix.
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm1 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm2 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm3 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm4 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm5 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm6 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm7 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm8 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm9 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm10 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm11 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm12 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm13 & ","
-        strHead &= "小計_" & gudt帳票ヘッダー項目Data(i33).mstrHeaderNm14 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm1 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm2 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm3 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm4 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm5 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm6 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm7 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm8 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm9 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm10 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm11 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm12 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm13 & ","
+        strHead &= "小計_" & gudt帳票ヘッダー項目Data(1).mstrHeaderNm14 & ","
 
         ' Every title ends with a comma, so the written line ends with one too.
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strHead) = True Then
@@ -97,7 +96,7 @@ Partial Public Class mFrmMT2701
     ''' <remarks></remarks>
     Private Function fncCSV_Write_Item() As Boolean
 
-        Dim i52 As Integer = 0
+        Dim intRow As Integer = 0
 
         ' The progress bar maximum is the row count. The bar is redrawn once per row before that
         ' row is written.
@@ -111,13 +110,13 @@ Partial Public Class mFrmMT2701
         Dim wdrMain As DataRow
         Dim strKeyData As String
 
-        For i52 = 0 To gdtbMain.Rows.Count - 1
+        For intRow = 0 To gdtbMain.Rows.Count - 1
 
-            gFrmプリント範囲.CntFP.mcntFPintPbar(1) = i52 + 1
+            gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intRow + 1
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
             gFrmプリント範囲.CntFP.Refresh()
 
-            wdrMain = gdtbMain.Rows(i52)
+            wdrMain = gdtbMain.Rows(intRow)
 
             ' The key is four columns: store code, store name, department code and department
             ' name. That is the same count as the leading title block.
