@@ -210,7 +210,7 @@ Partial Public Class mFrmMT2701
             .mudtSNAME(0).mintMAIN = 999
             .mudtSNAME(0).mlngSUB = 35
             If .fncその他名_get = True Then
-                gintIni移動反映 = CType(.mudtSNAME(0).mdecVALUE1, Decimal)
+                gintIni移動反映 = .mudtSNAME(0).mdecVALUE1
             End If
         End With
 
@@ -220,7 +220,7 @@ Partial Public Class mFrmMT2701
             .mudtSNAME(0).mintMAIN = 999
             .mudtSNAME(0).mlngSUB = 96
             If .fncその他名_get = True Then
-                gintSORI_Type = CType(.mudtSNAME(0).mdecVALUE1, Decimal)
+                gintSORI_Type = .mudtSNAME(0).mdecVALUE1
             End If
         End With
 

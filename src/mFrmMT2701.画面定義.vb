@@ -238,11 +238,7 @@ Partial Public Class mFrmMT2701
     '*　機  能：チェックボックスデータ変換処理
     '*******************************************************************************
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String _
-                                              , ByVal intI As Integer)
-
-        Dim i As Integer
-
-        i = intI
+                                              , ByVal i As Integer)
 
         ' The layout is: 1 flag, 2 group title, 3 to 6 X, Y, width and height. Then come eight
         ' boxes of four fields each: flag, X, Y, label. Box n starts at index 4n+3, so box 8 uses
@@ -294,11 +290,7 @@ Partial Public Class mFrmMT2701
     '*　機  能：ラジオボックスデータ変換処理
     '*******************************************************************************
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String _
-                                              , ByVal intI As Integer)
-
-        Dim i As Integer
-
-        i = intI
+                                              , ByVal i As Integer)
 
         ' This uses the same 39-field layout as the check box converter, with eight option slots
         ' of flag, X, Y and label.

@@ -97,7 +97,6 @@ Partial Public Class mFrmMT2701
     Private Function subPDFFile_Out() As Integer
         ' Returns the write status: 0 written, 1 no file name, 2 overwrite of an existing file
         ' refused, anything else a write failure.
-        Dim strFileName As String
         Dim intRet As Integer
 
         'gobjCommDBのプロパティを設定
@@ -112,7 +111,6 @@ Partial Public Class mFrmMT2701
         'ファイル書込処理
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intRet = gobjCommDB.mintCSV_Write_Status
 
         If intRet = 0 Then

@@ -759,7 +759,6 @@ Partial Public Class mFrmMT2701
 
     Private Sub subＣＳＶ書出処理()
 
-        Dim strFileName As String
         Dim intStatus As Integer
 
         With gobjCommDB
@@ -781,7 +780,6 @@ Partial Public Class mFrmMT2701
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
         Select Case intStatus
