@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
-Imports ActiveReports
+Imports DataDynamics.ActiveReports
 Partial Public Class mFrmMT2701
 	Inherits System.Windows.Forms.Form
 	''' <summary>

@@ -1,5 +1,5 @@
 Imports System.Math
-Imports ActiveReports
+Imports DataDynamics.ActiveReports
 
 Partial Public Class mFrmMT2701
     Inherits System.Windows.Forms.Form
