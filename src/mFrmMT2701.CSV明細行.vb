@@ -75,26 +75,26 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        Dim URKEI_01 As Integer = CInt(Row.Item("U_URKEI_01")) - CInt(Row.Item("U_DKEI_01"))
+        Dim intSORI As Integer = CInt(Row.Item("U_URKEI_01")) - CInt(Row.Item("U_DKEI_01"))
         ' Gross profit is built from the U_ columns only: U_URKEI minus U_DKEI, and U_ZURKEI minus
         ' U_ZDKEI. It does not use the S_ cost columns written just above, so changing which
         ' columns feed the cost group leaves this figure unchanged. The subtraction is done in
         ' Integer, so both results are whole numbers and can be negative.
-        Dim ZURKEI_01 As Integer = CInt(Row.Item("U_ZURKEI_01")) - CInt(Row.Item("U_ZDKEI_01"))
+        Dim intZSORI As Integer = CInt(Row.Item("U_ZURKEI_01")) - CInt(Row.Item("U_ZDKEI_01"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
         ' "#0" prints whole numbers the same way as "####0": no thousands separator, and a leading
         ' minus sign for a loss.
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
             ' Both operands are Integer, but "/" in Visual Basic always returns Double, so nothing
             ' is truncated before the ×100. Example: current 1000 − 700 = 300, prior 800 − 600 =
             ' 200, and 300 / 200 * 100 is written as "150.00". Two negative profits give a
             ' positive percentage: −50 / −100 becomes "50.00".
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -132,18 +132,18 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_02")) - CInt(Row.Item("U_DKEI_02"))
-        ' URKEI_01 and ZURKEI_01 are reused for every period despite the 01 in their names. Both
+        intSORI = CInt(Row.Item("U_URKEI_02")) - CInt(Row.Item("U_DKEI_02"))
+        ' intSORI and intZSORI are reused for every period despite the 01 in their names. Both
         ' are reassigned before they are read, so no value carries over from the previous period.
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_02")) - CInt(Row.Item("U_ZDKEI_02"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_02")) - CInt(Row.Item("U_ZDKEI_02"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -178,16 +178,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_03")) - CInt(Row.Item("U_DKEI_03"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_03")) - CInt(Row.Item("U_ZDKEI_03"))
+        intSORI = CInt(Row.Item("U_URKEI_03")) - CInt(Row.Item("U_DKEI_03"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_03")) - CInt(Row.Item("U_ZDKEI_03"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -222,16 +222,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_04")) - CInt(Row.Item("U_DKEI_04"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_04")) - CInt(Row.Item("U_ZDKEI_04"))
+        intSORI = CInt(Row.Item("U_URKEI_04")) - CInt(Row.Item("U_DKEI_04"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_04")) - CInt(Row.Item("U_ZDKEI_04"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -266,16 +266,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_05")) - CInt(Row.Item("U_DKEI_05"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_05")) - CInt(Row.Item("U_ZDKEI_05"))
+        intSORI = CInt(Row.Item("U_URKEI_05")) - CInt(Row.Item("U_DKEI_05"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_05")) - CInt(Row.Item("U_ZDKEI_05"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -310,16 +310,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_06")) - CInt(Row.Item("U_DKEI_06"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_06")) - CInt(Row.Item("U_ZDKEI_06"))
+        intSORI = CInt(Row.Item("U_URKEI_06")) - CInt(Row.Item("U_DKEI_06"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_06")) - CInt(Row.Item("U_ZDKEI_06"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -354,16 +354,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_07")) - CInt(Row.Item("U_DKEI_07"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_07")) - CInt(Row.Item("U_ZDKEI_07"))
+        intSORI = CInt(Row.Item("U_URKEI_07")) - CInt(Row.Item("U_DKEI_07"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_07")) - CInt(Row.Item("U_ZDKEI_07"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -398,16 +398,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_08")) - CInt(Row.Item("U_DKEI_08"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_08")) - CInt(Row.Item("U_ZDKEI_08"))
+        intSORI = CInt(Row.Item("U_URKEI_08")) - CInt(Row.Item("U_DKEI_08"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_08")) - CInt(Row.Item("U_ZDKEI_08"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -442,16 +442,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_09")) - CInt(Row.Item("U_DKEI_09"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_09")) - CInt(Row.Item("U_ZDKEI_09"))
+        intSORI = CInt(Row.Item("U_URKEI_09")) - CInt(Row.Item("U_DKEI_09"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_09")) - CInt(Row.Item("U_ZDKEI_09"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -486,16 +486,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_10")) - CInt(Row.Item("U_DKEI_10"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_10")) - CInt(Row.Item("U_ZDKEI_10"))
+        intSORI = CInt(Row.Item("U_URKEI_10")) - CInt(Row.Item("U_DKEI_10"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_10")) - CInt(Row.Item("U_ZDKEI_10"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -530,16 +530,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_11")) - CInt(Row.Item("U_DKEI_11"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_11")) - CInt(Row.Item("U_ZDKEI_11"))
+        intSORI = CInt(Row.Item("U_URKEI_11")) - CInt(Row.Item("U_DKEI_11"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_11")) - CInt(Row.Item("U_ZDKEI_11"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -574,16 +574,16 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_12")) - CInt(Row.Item("U_DKEI_12"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_12")) - CInt(Row.Item("U_ZDKEI_12"))
+        intSORI = CInt(Row.Item("U_URKEI_12")) - CInt(Row.Item("U_DKEI_12"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_12")) - CInt(Row.Item("U_ZDKEI_12"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
         '予算　売上計画　前年売上　累計売上（売りの） カンマ区切り
@@ -620,18 +620,18 @@ Partial Public Class mFrmMT2701
 
         '粗利計算
         '必要変数の代入
-        URKEI_01 = CInt(Row.Item("U_URKEI_13")) - CInt(Row.Item("U_DKEI_13"))
-        ZURKEI_01 = CInt(Row.Item("U_ZURKEI_13")) - CInt(Row.Item("U_ZDKEI_13"))
+        intSORI = CInt(Row.Item("U_URKEI_13")) - CInt(Row.Item("U_DKEI_13"))
+        intZSORI = CInt(Row.Item("U_ZURKEI_13")) - CInt(Row.Item("U_ZDKEI_13"))
         '粗利　前年粗利
-        strData += Format(URKEI_01, "#0") & ","
-        strData += Format(ZURKEI_01, "#0") & ","
+        strData += Format(intSORI, "#0") & ","
+        strData += Format(intZSORI, "#0") & ","
         '粗利率
-        If (URKEI_01 = 0) Or (ZURKEI_01 = 0) Then
+        If (intSORI = 0) Or (intZSORI = 0) Then
             strData += "0" & ","
         Else
             ' The final ratio ends the line with a comma like every other field. Callers that need
             ' no trailing separator must remove it themselves.
-            strData += Format((URKEI_01 / ZURKEI_01) * 100, "#0.00") & ","
+            strData += Format((intSORI / intZSORI) * 100, "#0.00") & ","
         End If
 
     End Sub
