@@ -41,13 +41,11 @@ Partial Public Class mFrmMT2701
     End Sub
 
     'メイン処理
-#Disable Warning BC42105 ' 関数は、すべての制御パスに値を返しません
     ''' <summary>
     ''' Windows Forms needs a single-threaded apartment on the UI thread.
     ''' </summary>
     <STAThread()> _
     Public Shared Sub Main()
-#Enable Warning BC42105 ' 関数は、すべての制御パスに値を返しません
         Application.Run(New mFrmMT2701)
     End Sub
 
