@@ -35,28 +35,25 @@ Partial Public Class RptMT2701_Out
 
     '2005/08/09 項目別にアイテム名を格納    -------------------------↓
     Private Sub Subアイテム名称()
-        Dim cnt As Integer
-
-        ' The index is fixed at 1, so every row takes its labels from the first entry of
-        ' gudt帳票ヘッダー項目Data, and that entry must exist.
-        cnt = 1
+        ' Every row takes its labels from the first entry of gudt帳票ヘッダー項目Data, and that
+        ' entry must exist.
 
         ' " : " is appended even when the name is empty, so an unused column still shows the
         ' separator.
-        txtH01.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm1 & " : "
-        txtH02.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm2 & " : "
-        txtH03.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm3 & " : "
-        txtH04.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm4 & " : "
-        txtH05.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm5 & " : "
-        txtH06.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm6 & " : "
-        txtH07.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm7 & " : "
-        txtH08.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm8 & " : "
-        txtH09.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm9 & " : "
-        txtH10.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm10 & " : "
-        txtH11.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm11 & " : "
-        txtH12.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm12 & " : "
-        txtH13.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm13 & " : "
-        txtH14.Text = gudt帳票ヘッダー項目Data(cnt).mstrHeaderNm14 & " : "
+        txtH01.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm1 & " : "
+        txtH02.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm2 & " : "
+        txtH03.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm3 & " : "
+        txtH04.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm4 & " : "
+        txtH05.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm5 & " : "
+        txtH06.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm6 & " : "
+        txtH07.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm7 & " : "
+        txtH08.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm8 & " : "
+        txtH09.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm9 & " : "
+        txtH10.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm10 & " : "
+        txtH11.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm11 & " : "
+        txtH12.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm12 & " : "
+        txtH13.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm13 & " : "
+        txtH14.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm14 & " : "
 
     End Sub
     '2005/08/09 項目別にアイテム名を格納    -------------------------↑

@@ -173,18 +173,15 @@ Partial Public Class RptMT2701_Out
             Me.txtHDATE12.Font = MFont
         End If
 
-        Dim i As Integer
-
         mintTENPO_CD = CInt(Me.lblH_TENPO_CD.Text)
 
         ' Header row 2 supplies the store label and the department code and name; the footer reads
         ' rows 1 and 3.
-        i = 2
-        Me.lblHTenpo.Text = gudt帳票ヘッダー項目Data(i).mstrHeaderNm1
+        Me.lblHTenpo.Text = gudt帳票ヘッダー項目Data(2).mstrHeaderNm1
 
         '部門コード・名称
-        Me.lblHBumon.Text = gudt帳票ヘッダー項目Data(i).mstrHeaderNm3
-        Me.lblHBumonNm.Text = gudt帳票ヘッダー項目Data(i).mstrHeaderNm4
+        Me.lblHBumon.Text = gudt帳票ヘッダー項目Data(2).mstrHeaderNm3
+        Me.lblHBumonNm.Text = gudt帳票ヘッダー項目Data(2).mstrHeaderNm4
 
         ' A yyyymm integer is shown with a slash: 202404 prints as "2024/04".
         Me.txtHDATE01.Text = Format(gMonth(1).intMonth, "0000/00")
@@ -312,24 +309,21 @@ Partial Public Class RptMT2701_Out
     ''' </summary>
     Private Sub Sub店合計アイテム名称()
 
-        Dim intIndex As Integer '見出し位置
-
         Me.txtTBumonNm.Text = gudt帳票ヘッダー項目Data(3).mstrHeaderNm2
-        intIndex = 1
-        Me.txtTH01.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm1 & " : "
-        Me.txtTH02.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm2 & " : "
-        Me.txtTH03.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & " : "
-        Me.txtTH04.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & " : "
-        Me.txtTH05.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & " : "
-        Me.txtTH06.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & " : "
-        Me.txtTH07.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & " : "
-        Me.txtTH08.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & " : "
-        Me.txtTH09.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & " : "
-        Me.txtTH10.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm10 & " : "
-        Me.txtTH11.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm11 & " : "
-        Me.txtTH12.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm12 & " : "
-        Me.txtTH13.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm13 & " : "
-        Me.txtTH14.Text = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm14 & " : "
+        Me.txtTH01.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm1 & " : "
+        Me.txtTH02.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm2 & " : "
+        Me.txtTH03.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm3 & " : "
+        Me.txtTH04.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm4 & " : "
+        Me.txtTH05.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm5 & " : "
+        Me.txtTH06.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm6 & " : "
+        Me.txtTH07.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm7 & " : "
+        Me.txtTH08.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm8 & " : "
+        Me.txtTH09.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm9 & " : "
+        Me.txtTH10.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm10 & " : "
+        Me.txtTH11.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm11 & " : "
+        Me.txtTH12.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm12 & " : "
+        Me.txtTH13.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm13 & " : "
+        Me.txtTH14.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm14 & " : "
 
     End Sub
 #End Region
