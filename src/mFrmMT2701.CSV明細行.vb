@@ -133,8 +133,8 @@ Partial Public Class mFrmMT2701
         '粗利計算
         '必要変数の代入
         intSORI = CInt(Row.Item("U_URKEI_02")) - CInt(Row.Item("U_DKEI_02"))
-        ' intSORI and intZSORI are reused for every period despite the 01 in their names. Both
-        ' are reassigned before they are read, so no value carries over from the previous period.
+        ' intSORI and intZSORI serve every period. Both are reassigned before they are read, so
+        ' no value carries over from the previous period.
         intZSORI = CInt(Row.Item("U_ZURKEI_02")) - CInt(Row.Item("U_ZDKEI_02"))
         '粗利　前年粗利
         strData += Format(intSORI, "#0") & ","
